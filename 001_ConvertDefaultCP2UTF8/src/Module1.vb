@@ -7,7 +7,7 @@ Module Module1
 Sub main(ByVal CmdArgs() As String)
 ' UBound is 1 only for exactly two arguments; none gives -1.
 If UBound(CmdArgs) <> 1 Then
-    MsgBox("Require two arguments in command line" & Chr(13) & Chr(10) & _
+    MsgBox("Require two arguments in command line" & vbCrLf & _
         "ConvertDefaultCP2UTF8.exe FileFrom FileTo")
     Exit Sub
 End If
